@@ -148,9 +148,9 @@ Public Class Fen_Princ
         SAI_IDJeu.Text = sIDduJeu
         SAI_DescduJeu.Text = cleregistre.GetValue("Description")
         SAI_Dev.Text = cleregistre.GetValue("DeveloperName")
-        SAI_URLDev.Text = cleregistre.GetValue("DeveloperURL")
+        SAI_URLDev.Text = cleregistre.GetValue("DeveloperUrl")
         SAI_Editeur.Text = cleregistre.GetValue("PublisherName")
-        SAI_URLEditeur.Text = cleregistre.GetValue("PublisherURL")
+        SAI_URLEditeur.Text = cleregistre.GetValue("PublisherUrl")
         SAI_DateSortie.Text = cleregistre.GetValue("ReleaseDate")
         sImage = cleregistre.GetValue("BoxArt")
         gsImageEnCours = sImage
@@ -204,6 +204,7 @@ Public Class Fen_Princ
         Champs_Droitactifs(1)
         EffacerChamps()
         gsImageEnCours = Nothing
+        gsimageoriginale = Nothing
         SAI_NomduJeu.Focus()
     End Sub
 
@@ -227,7 +228,7 @@ Public Class Fen_Princ
 
         'supprime l'image de la box présente dans C:\Users\...\AppData\Local\Microsoft\Windows\GameExplorer\GamesBoxArt\
         For Each imageafantouiller In My.Computer.FileSystem.GetFiles(gsCheminBoxArt)
-            If System.IO.Path.GetFileNameWithoutExtension(imageafantouiller) = System.IO.Path.GetFileNameWithoutExtension(SimagetoDelete) Then My.Computer.FileSystem.DeleteFile(imageafantouiller, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.DeletePermanently)
+            If System.IO.Path.GetFileNameWithoutExtension(imageafantouiller) = System.IO.Path.GetFileNameWithoutExtension(SimagetoDelete) Then My.Computer.FileSystem.DeleteFile(imageafantouiller)
         Next imageafantouiller
 
 
@@ -276,7 +277,7 @@ Public Class Fen_Princ
     Private Sub EffacerFichiersTempo()
         Dim IDSanscrochet = SAI_IDJeu.Text.Replace("{", "").Replace("}", "")
         For Each tempo In My.Computer.FileSystem.GetFiles(gsRepertoireComplet)
-            If System.IO.Path.GetFileNameWithoutExtension(tempo) = IDSanscrochet Then My.Computer.FileSystem.DeleteFile(tempo, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+            If System.IO.Path.GetFileNameWithoutExtension(tempo) = IDSanscrochet Then My.Computer.FileSystem.DeleteFile(tempo)
         Next tempo
     End Sub
 
@@ -306,7 +307,8 @@ Public Class Fen_Princ
         Dim annee As String = mesecondes(18) & mesecondes(17) & mesecondes(15) & mesecondes(14) & mesecondes(12) & mesecondes(14) & mesecondes(0) & mesecondes(1) & "AAAA"
         Dim sResultat As String = mesecondes(0) & mesecondes(1) & mesecondes(3) & mesecondes(4) & mesecondes(6) & mesecondes(7) & mesecondes(8) & mesecondes(9)
 
-        SAI_IDJeu.Text = "{" & sResultat & "-" & moisheurescondesjours & "-" & PoidNom & "-" & PoidExecutable & "-" & annee & "}"
+        'en minuscules, comme le registre de Mono rend les noms de clés
+        SAI_IDJeu.Text = LCase("{" & sResultat & "-" & moisheurescondesjours & "-" & PoidNom & "-" & PoidExecutable & "-" & annee & "}")
     End Sub
 
     Private Sub Creations_Raccourcis_et_Images()
@@ -335,7 +337,7 @@ Public Class Fen_Princ
             sArguments = Strings.Right(SAI_ExecduJeu.Text, SAI_ExecduJeu.Text.Length - position - 3)
         End If
 
-        If My.Computer.FileSystem.FileExists(sDossierAcreerPlayTasks & "Play.lnk") Then My.Computer.FileSystem.DeleteFile(sDossierAcreerPlayTasks & "Play.lnk", FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+        If My.Computer.FileSystem.FileExists(sDossierAcreerPlayTasks & "Play.lnk") Then My.Computer.FileSystem.DeleteFile(sDossierAcreerPlayTasks & "Play.lnk")
         Dim objShortcut As WshShortcut = CType(WshShell.CreateShortcut(sDossierAcreerPlayTasks & "Play.lnk"), WshShortcut)
         With objShortcut
             .TargetPath = sChemin
@@ -387,20 +389,20 @@ Public Class Fen_Princ
         Dim CheminCompletImage As String
         If sTypeImage = Nothing Then : CheminCompletImage = Nothing : Else : CheminCompletImage = gsRepertoireComplet & "\" & IDSanscrochet & sTypeImage : End If
         Dim CheminCompletTxtAttributs As String = gsRepertoireComplet & "\" & IDSanscrochet & ".txt"
-        If My.Computer.FileSystem.FileExists(CheminCompletTxtAttributs) Then My.Computer.FileSystem.DeleteFile(CheminCompletTxtAttributs, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+        If My.Computer.FileSystem.FileExists(CheminCompletTxtAttributs) Then My.Computer.FileSystem.DeleteFile(CheminCompletTxtAttributs)
 
         My.Computer.FileSystem.WriteAllText(CheminCompletTxtAttributs, SAI_IDJeu.Text & sSeparateur & SAI_NomduJeu.Text & sSeparateur & SAI_ExecduJeu.Text & sSeparateur & SAI_DescduJeu.Text & sSeparateur & SAI_Dev.Text & sSeparateur & SAI_URLDev.Text & sSeparateur & SAI_Editeur.Text & sSeparateur & SAI_URLEditeur.Text & sSeparateur & COMBO_Genre.Text & sSeparateur & CheminCompletImage & sSeparateur & SAI_DateSortie.Text, True)
 
         Dim TitreSansDP = SAI_NomduJeu.Text
         TitreSansDP = Replace(TitreSansDP, ":", "-")
         Dim ZipCompletPath As String = gsRepertoireComplet & "\" & "Edj M - " & TitreSansDP & ".zip"
-        If My.Computer.FileSystem.FileExists(ZipCompletPath) Then My.Computer.FileSystem.DeleteFile(ZipCompletPath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+        If My.Computer.FileSystem.FileExists(ZipCompletPath) Then My.Computer.FileSystem.DeleteFile(ZipCompletPath)
         Dim zip As Package = System.IO.Packaging.Package.Open(ZipCompletPath, FileMode.OpenOrCreate, FileAccess.ReadWrite)
         If My.Computer.FileSystem.FileExists(CheminCompletImage) Then AddToArchive(zip, CheminCompletImage)
         If My.Computer.FileSystem.FileExists(CheminCompletTxtAttributs) Then AddToArchive(zip, CheminCompletTxtAttributs)
         zip.Close()
-        If My.Computer.FileSystem.FileExists(CheminCompletTxtAttributs) Then My.Computer.FileSystem.DeleteFile(CheminCompletTxtAttributs, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
-        If My.Computer.FileSystem.FileExists(CheminCompletImage) Then My.Computer.FileSystem.DeleteFile(CheminCompletImage, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+        If My.Computer.FileSystem.FileExists(CheminCompletTxtAttributs) Then My.Computer.FileSystem.DeleteFile(CheminCompletTxtAttributs)
+        If My.Computer.FileSystem.FileExists(CheminCompletImage) Then My.Computer.FileSystem.DeleteFile(CheminCompletImage)
 
     End Sub
 
