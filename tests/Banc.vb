@@ -12,7 +12,7 @@ Public MustInherit Class Banc
 
     Private Shared ReadOnly Racine As String = Path.Combine(Path.GetTempPath(), "edjm-essais-" & Process.GetCurrentProcess().Id)
     Private Const CleSID As String = "SOFTWARE\Microsoft\Protected Storage System Provider"
-    Protected Shared ReadOnly SID As String
+    Private Shared ReadOnly SID As String
     Private Shared ReadOnly SIDCree As Boolean
     Protected Shared ReadOnly CheminJeux As String
     Protected ReadOnly Profil As String = Path.Combine(Racine, "profil")
@@ -42,18 +42,14 @@ Public MustInherit Class Banc
         File.Delete(Path.Combine(Application.StartupPath, "Genres.txt"))
     End Sub
 
-    Protected ReadOnly Property BoxArt As String
-        Get
-            Return Path.Combine(Profil, "AppData/Local/Microsoft/Windows/GameExplorer/GamesBoxArt")
-        End Get
-    End Property
+    Protected ReadOnly BoxArt As String = Path.Combine(Profil, "AppData/Local/Microsoft/Windows/GameExplorer/GamesBoxArt")
 
     Protected Function PlayLnk(ByVal id As String) As String
         Return Path.Combine(Profil, "AppData/Local/Microsoft/Windows/GameExplorer", id, "PlayTasks/0/Play.lnk")
     End Function
 
     ''' <summary>Enregistre un jeu comme le fait le programme ; les valeurs vont par paires nom, valeur.</summary>
-    Protected Function Jeu(ByVal id As String, ByVal titre As String, ByVal ParamArray valeurs As String()) As String
+    Protected Sub Jeu(ByVal id As String, ByVal titre As String, ByVal ParamArray valeurs As String())
         Using cle = Registry.LocalMachine.CreateSubKey(CheminJeux & "\" & id)
             cle.SetValue("Title", titre)
             cle.SetValue("AppExePath", "/opt/jeux/" & titre & ".exe")
@@ -61,8 +57,7 @@ Public MustInherit Class Banc
                 cle.SetValue(valeurs(i), valeurs(i + 1))
             Next
         End Using
-        Return id
-    End Function
+    End Sub
 
     Protected Function Valeur(ByVal id As String, ByVal nom As String) As Object
         Using cle = Registry.LocalMachine.OpenSubKey(CheminJeux & "\" & id)
@@ -97,12 +92,11 @@ Public MustInherit Class Banc
         Return chemin
     End Function
 
-    Protected Function Ouvrir() As Fen_Princ
+    Protected Sub Ouvrir()
         F = New Fen_Princ()
         F.Show()
         Application.DoEvents()
-        Return F
-    End Function
+    End Sub
 
     Protected Function Ctl(Of T As Control)(ByVal nom As String) As T
         Return CType(F.Controls(nom), T)
@@ -134,16 +128,19 @@ Public MustInherit Class Banc
     ''' </summary>
     Protected Function Cliquer(ByVal nom As String, Optional ByVal reponse As String = Nothing) As String
         Dim vu As String = Nothing
+        Dim repondues As New List(Of Form)
         Using minuterie As New Timer With {.Interval = 50}
             AddHandler minuterie.Tick,
                 Sub()
-                    Dim boite = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x IsNot F AndAlso x.Visible)
+                    Dim boite = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(x) x IsNot F AndAlso x.Visible)
                     If boite Is Nothing Then Exit Sub
-                    minuterie.Stop()
+                    ' une boîte déjà répondue et toujours ouverte est fermée : aucun essai n'attend
+                    If repondues.Contains(boite) Then boite.Close() : Exit Sub
+                    repondues.Add(boite)
                     Try
-                        vu = Repondre(boite, reponse)
+                        vu = If(vu, Repondre(boite, reponse))
                     Catch ex As Exception
-                        vu = ex.ToString()
+                        vu = If(vu, ex.ToString())
                         boite.Close()
                     End Try
                 End Sub
@@ -161,13 +158,14 @@ Public MustInherit Class Banc
     Private Shared Function Repondre(ByVal boite As Form, ByVal reponse As String) As String
         Dim tous = Descendants(boite).ToList()
         Dim texte = boite.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-        If texte IsNot Nothing Then
-            tous.OfType(Of Button)().First().PerformClick()
-            Return CStr(texte.GetValue(boite))
+        Dim bouton = tous.OfType(Of Button)().First()
+        If texte Is Nothing Then
+            tous.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = reponse
+            bouton = tous.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "Open")
         End If
-        tous.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = reponse
-        tous.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "Open").PerformClick()
-        Return boite.Text
+        ' cliqué hors de la minuterie, pour qu'elle réponde aussi à une boîte que ce clic ouvrirait
+        boite.BeginInvoke(New MethodInvoker(AddressOf bouton.PerformClick))
+        Return If(texte Is Nothing, boite.Text, CStr(texte.GetValue(boite)))
     End Function
 
     Private Shared Iterator Function Descendants(ByVal parent As Control) As IEnumerable(Of Control)

@@ -205,17 +205,20 @@ Public Class Travaux
         Jeu("{e-1}", "Existant")
         Ouvrir()
         Directory.CreateDirectory(Fichiers)
-        Dim zip = Path.Combine(Profil, "paquet.zip")
-        Using paquet = Package.Open(zip, FileMode.Create)
-            Dim octets = Text.Encoding.UTF8.GetBytes(Join({"a/b", "Paquet", "/opt/jeux/P.exe", "", "", "", "", "", "", "", ""}, F.sSeparateur))
-            paquet.CreatePart(New Uri("/paquet.txt", UriKind.Relative), "text/plain").GetStream().Write(octets, 0, octets.Length)
-        End Using
+        Dim paquet = Function(id As String)
+                         Dim zip = Path.Combine(Profil, "paquet.zip")
+                         Using p = Package.Open(zip, FileMode.Create)
+                             Dim octets = Text.Encoding.UTF8.GetBytes(Join({id, "Paquet", "/opt/jeux/P.exe", "", "", "", "", "", "", "", ""}, F.sSeparateur))
+                             p.CreatePart(New Uri("/paquet.txt", UriKind.Relative), "text/plain").GetStream().Write(octets, 0, octets.Length)
+                         End Using
+                         Return zip
+                     End Function
         Cliquer("BTN_AjouterJeu")
-        Cliquer("BTN_Chargerpackage", zip)
+        Cliquer("BTN_Chargerpackage", paquet("a/b"))
         Assert.Equal({"", "Paquet"}, {"SAI_IDJeu", "SAI_NomduJeu"}.Select(AddressOf Champ))
         Cliquer("BTN_Annuler")
         Cliquer("BTN_ModifierJeu")
-        Cliquer("BTN_Chargerpackage", zip)
+        Cliquer("BTN_Chargerpackage", paquet("{autre}"))
         Assert.Equal({"{e-1}", "Paquet"}, {"SAI_IDJeu", "SAI_NomduJeu"}.Select(AddressOf Champ))
     End Sub
 
