@@ -125,10 +125,12 @@ Public Class Fen_Princ
         For Each jeu As String In ListeJeux
             Subkeyjeudupc = cleregistre.OpenSubKey(jeu)
             tableauinfos(0) = Subkeyjeudupc.GetValue("Title")
+            Subkeyjeudupc.Close()
             tableauinfos(1) = jeu
             listeitem = New ListViewItem(tableauinfos)
             Table_Jeux.Items.Add(listeitem)
         Next
+        cleregistre.Close()
         If Table_Jeux.Items.Count < 1 Then
             Exit Sub
         End If
@@ -156,18 +158,21 @@ Public Class Fen_Princ
         gsImageEnCours = sImage
         gsimageoriginale = gsImageEnCours
         If Strings.Left(sImage, 4).ToLower Like "http" Then
-            IMG_Jeu.Image = Image.FromStream(Create(sImage).GetResponse().GetResponseStream())
+            Using reponse = Create(sImage).GetResponse()
+                IMG_Jeu.Image = Image.FromStream(reponse.GetResponseStream())
+            End Using
         ElseIf sImage = Nothing Then
             IMG_Jeu.Image = My.Resources.croix_rouge
         ElseIf My.Computer.FileSystem.FileExists(sImage) Then
-            Dim chargementOK As New FileStream(sImage, FileMode.Open)
-            IMG_Jeu.Image = Image.FromStream(chargementOK)
-            chargementOK.Close()
+            Using chargementOK As New FileStream(sImage, FileMode.Open)
+                IMG_Jeu.Image = Image.FromStream(chargementOK)
+            End Using
         Else
             IMG_Jeu.Image = My.Resources.croix_rouge
         End If
 
         COMBO_Genre.Text = cleregistre.GetValue("Genre")
+        cleregistre.Close()
 
 
     End Sub
@@ -246,12 +251,13 @@ Public Class Fen_Princ
         Dim NomImage As String = OpenFileDialogImage.FileName.ToString
         If NomImage = Nothing Then Exit Sub
         gsImageEnCours = NomImage
-        Dim newimage As New FileStream(NomImage, FileMode.Open)
-        IMG_Jeu.Image = Image.FromStream(newimage)
-        newimage.Close()
+        Using newimage As New FileStream(NomImage, FileMode.Open)
+            IMG_Jeu.Image = Image.FromStream(newimage)
+        End Using
     End Sub
 
     Private Sub BTN_Explorateur_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BTN_Explorateur.Click
+        OpenFileDialogImage.FileName = Nothing
         OpenFileDialogImage.Title = "Sélectionner l'exécutable du jeu"
         OpenFileDialogImage.Filter = "Programmes (*.EXE;*.BAT)|*.EXE;*.BAT|Tous les fichiers (*.*)|*.*"
         OpenFileDialogImage.ShowDialog()
@@ -297,7 +303,7 @@ Public Class Fen_Princ
         For laii As Integer = 0 To SAI_ExecduJeu.Text.Length - 1
             ValeurPoidsExe += Asc(SAI_ExecduJeu.Text(laii))
         Next laii
-        Dim mesecondes As String = Date.Now.ToString
+        Dim mesecondes As String = Date.Now.ToString("dd/MM/yyyy HH:mm:ss", Globalization.CultureInfo.InvariantCulture)
         Dim moisheurescondesjours As String = mesecondes(11) & mesecondes(12) & mesecondes(14) & mesecondes(15)
         Dim PoidNom As String = Format(ValeurPoidsNom, "0000").ToString
         PoidNom = PoidNom(0) & PoidNom(1) & PoidNom(2) & PoidNom(3)
@@ -426,7 +432,7 @@ Public Class Fen_Princ
         For Each part As System.IO.Packaging.PackagePart In zip.GetParts
             Dim CheminCompletFichier As String = System.IO.Path.Combine(gsRepertoireComplet, part.Uri.OriginalString.ToString.Replace("/", ""))
             Using source As Stream = part.GetStream(FileMode.Open, FileAccess.Read)
-                Using target As Stream = File.OpenWrite(CheminCompletFichier)
+                Using target As Stream = File.Create(CheminCompletFichier)
                     Dim buffer(10000) As Byte
                     Dim bytesRead As Int32 = source.Read(buffer, 0, buffer.Length)
                     Do While (bytesRead > 0)
@@ -459,9 +465,9 @@ Public Class Fen_Princ
         'si présence image :charge l'image, sinon affiche la croix rouge
         If cheminCompletIMG <> Nothing Then
             gsImageEnCours = cheminCompletIMG
-            Dim chargementOK As New FileStream(gsImageEnCours, FileMode.Open)
-            IMG_Jeu.Image = Image.FromStream(chargementOK)
-            chargementOK.Close()
+            Using chargementOK As New FileStream(gsImageEnCours, FileMode.Open)
+                IMG_Jeu.Image = Image.FromStream(chargementOK)
+            End Using
         End If
 
     End Sub

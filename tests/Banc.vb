@@ -124,7 +124,7 @@ Public MustInherit Class Banc
 
     ''' <summary>
     ''' Clique sur un bouton (ou une image) de la fenêtre. Une boîte de dialogue qu'il ouvre reçoit la réponse
-    ''' donnée : un chemin pour un sélecteur de fichier, Nothing pour OK. Rend le texte de la boîte, Nothing sans boîte.
+    ''' donnée : un chemin pour un sélecteur de fichier, Nothing pour OK ou Annuler. Rend le texte de la boîte, Nothing sans boîte.
     ''' </summary>
     Protected Function Cliquer(ByVal nom As String, Optional ByVal reponse As String = Nothing) As String
         Dim vu As String = Nothing
@@ -161,7 +161,7 @@ Public MustInherit Class Banc
         Dim bouton = tous.OfType(Of Button)().First()
         If texte Is Nothing Then
             tous.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = reponse
-            bouton = tous.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "Open")
+            bouton = tous.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = If(reponse Is Nothing, "Cancel", "Open"))
         End If
         ' cliqué hors de la minuterie, pour qu'elle réponde aussi à une boîte que ce clic ouvrirait
         boite.BeginInvoke(New MethodInvoker(AddressOf bouton.PerformClick))

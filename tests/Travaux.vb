@@ -70,6 +70,9 @@ Public Class Travaux
         Saisir("SAI_DateSortie", "2021")
         Saisir("COMBO_Genre", "FPS")
         Assert.Equal("Sélectionner l'image du jeu", Cliquer("IMG_Jeu", boite))
+        ' annuler le choix de l'exécutable après celui de l'image ne met pas l'image en exécutable
+        Cliquer("BTN_Explorateur")
+        Assert.Equal("", Champ("SAI_ExecduJeu"))
         Assert.Equal("Sélectionner l'exécutable du jeu", Cliquer("BTN_Explorateur", exe))
         Assert.Null(Cliquer("BTN_Valider"))
 
@@ -81,11 +84,18 @@ Public Class Travaux
         Assert.Equal({"TargetPath=" & exe, "WindowStyle=1", "IconLocation=" & exe & ",0", "Arguments=", "WorkingDirectory=" & Path.GetDirectoryName(exe)}, File.ReadAllLines(PlayLnk(id)))
         Assert.Equal({"Alpha Run", "http://dev.test", "http://edit.test"}, {"SAI_NomduJeu", "SAI_URLDev", "SAI_URLEditeur"}.Select(AddressOf Champ))
 
-        ' un jeu sans image, ajouté après un jeu qui en a une, n'a pas de BoxArt
+        ' un jeu sans image, ajouté après un jeu qui en a une, n'a pas de BoxArt ;
+        ' ajouté sous une autre culture (date « 2026/12/15 7:05:09 »), il a un ID valide
         Cliquer("BTN_AjouterJeu")
         Saisir("SAI_NomduJeu", "Beta")
         Saisir("SAI_ExecduJeu", "/opt/jeux/Beta.exe")
-        Cliquer("BTN_Valider")
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("ja-JP")
+        Try
+            Cliquer("BTN_Valider")
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
         Dim beta = Cles().Single(Function(c) Valeur(c, "Title").Equals("Beta"))
         Assert.Null(Valeur(beta, "BoxArt"))
     End Sub
