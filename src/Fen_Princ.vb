@@ -8,7 +8,7 @@ Public Class Fen_Princ
     Public gsSID_Identifie As String
     Public gsCheminRegistre As String
     Public gsCheminBoxArt As String
-    Public gsGscheminRepJeux As String
+    Public gsCheminRepJeux As String
     Public gbImageModifié As Boolean
     Public gsRepertoireComplet As String
     Public gsImageEnCours As String
@@ -99,7 +99,7 @@ Public Class Fen_Princ
         My.Computer.FileSystem.CreateDirectory(gsRepertoireUsers & "\AppData\Local\Microsoft\Windows\GameExplorer\GamesBoxArt\")
         My.Computer.FileSystem.CreateDirectory(Application.StartupPath & "\Fichiers\")
         gsCheminBoxArt = gsRepertoireUsers & "\AppData\Local\Microsoft\Windows\GameExplorer\GamesBoxArt"
-        gsGscheminRepJeux = gsRepertoireUsers & "\AppData\Local\Microsoft\Windows\GameExplorer"
+        gsCheminRepJeux = gsRepertoireUsers & "\AppData\Local\Microsoft\Windows\GameExplorer"
     End Sub
 
     Private Sub Charger_les_Genres()
@@ -237,7 +237,7 @@ Public Class Fen_Princ
         Next imageafantouiller
 
 
-        Dim dossieracreerPlayTasks As String = gsGscheminRepJeux & "\" & SAI_IDJeu.Text
+        Dim dossieracreerPlayTasks As String = gsCheminRepJeux & "\" & SAI_IDJeu.Text
         If My.Computer.FileSystem.DirectoryExists(dossieracreerPlayTasks) Then My.Computer.FileSystem.DeleteDirectory(dossieracreerPlayTasks, FileIO.DeleteDirectoryOption.DeleteAllContents)
         EffacerChamps()
         Charge_Liste_Jeux()
@@ -326,7 +326,7 @@ Public Class Fen_Princ
             End If
         End If
         'crée le répertoire
-        Dim sDossierAcreerPlayTasks = gsGscheminRepJeux & "\" & SAI_IDJeu.Text & "\PlayTasks\0\"
+        Dim sDossierAcreerPlayTasks = gsCheminRepJeux & "\" & SAI_IDJeu.Text & "\PlayTasks\0\"
         My.Computer.FileSystem.CreateDirectory(sDossierAcreerPlayTasks)
         'Sépare le chemin de l'exe et les arguments
         Dim WshShell As New WshShell
