@@ -297,24 +297,24 @@ Public Class Fen_Princ
     Private Sub GenererIDjeux()
         Dim ValeurPoidsNom As Integer = 0
         Dim ValeurPoidsExe As Integer = 0
-        For laii As Integer = 0 To SAI_NomduJeu.Text.Length - 1
-            ValeurPoidsNom += Asc(SAI_NomduJeu.Text(laii))
-        Next laii
-        For laii As Integer = 0 To SAI_ExecduJeu.Text.Length - 1
-            ValeurPoidsExe += Asc(SAI_ExecduJeu.Text(laii))
-        Next laii
-        Dim mesecondes As String = Date.Now.ToString("dd/MM/yyyy HH:mm:ss", Globalization.CultureInfo.InvariantCulture)
-        Dim moisheurescondesjours As String = mesecondes(11) & mesecondes(12) & mesecondes(14) & mesecondes(15)
+        For i As Integer = 0 To SAI_NomduJeu.Text.Length - 1
+            ValeurPoidsNom += Asc(SAI_NomduJeu.Text(i))
+        Next i
+        For i As Integer = 0 To SAI_ExecduJeu.Text.Length - 1
+            ValeurPoidsExe += Asc(SAI_ExecduJeu.Text(i))
+        Next i
+        Dim sDateHeure As String = Date.Now.ToString("dd/MM/yyyy HH:mm:ss", Globalization.CultureInfo.InvariantCulture)
+        Dim sHeureMinute As String = sDateHeure(11) & sDateHeure(12) & sDateHeure(14) & sDateHeure(15)
         Dim PoidNom As String = Format(ValeurPoidsNom, "0000").ToString
         PoidNom = PoidNom(0) & PoidNom(1) & PoidNom(2) & PoidNom(3)
         Dim PoidExecutable As String = Format(ValeurPoidsExe, "0000").ToString
         PoidExecutable = PoidExecutable(0) & PoidExecutable(1) & PoidExecutable(2) & PoidExecutable(3)
 
-        Dim annee As String = mesecondes(18) & mesecondes(17) & mesecondes(15) & mesecondes(14) & mesecondes(12) & mesecondes(14) & mesecondes(0) & mesecondes(1) & "AAAA"
-        Dim sResultat As String = mesecondes(0) & mesecondes(1) & mesecondes(3) & mesecondes(4) & mesecondes(6) & mesecondes(7) & mesecondes(8) & mesecondes(9)
+        Dim sDernierGroupe As String = sDateHeure(18) & sDateHeure(17) & sDateHeure(15) & sDateHeure(14) & sDateHeure(12) & sDateHeure(14) & sDateHeure(0) & sDateHeure(1) & "AAAA"
+        Dim sJourMoisAnnee As String = sDateHeure(0) & sDateHeure(1) & sDateHeure(3) & sDateHeure(4) & sDateHeure(6) & sDateHeure(7) & sDateHeure(8) & sDateHeure(9)
 
         'en minuscules, comme le registre de Mono rend les noms de clés
-        SAI_IDJeu.Text = LCase("{" & sResultat & "-" & moisheurescondesjours & "-" & PoidNom & "-" & PoidExecutable & "-" & annee & "}")
+        SAI_IDJeu.Text = LCase("{" & sJourMoisAnnee & "-" & sHeureMinute & "-" & PoidNom & "-" & PoidExecutable & "-" & sDernierGroupe & "}")
     End Sub
 
     Private Sub Creations_Raccourcis_et_Images()
