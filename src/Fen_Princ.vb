@@ -237,8 +237,8 @@ Public Class Fen_Princ
         Next imageafantouiller
 
 
-        Dim dossieracreerPlayTasks As String = gsCheminRepJeux & "\" & SAI_IDJeu.Text
-        If My.Computer.FileSystem.DirectoryExists(dossieracreerPlayTasks) Then My.Computer.FileSystem.DeleteDirectory(dossieracreerPlayTasks, FileIO.DeleteDirectoryOption.DeleteAllContents)
+        Dim dossierJeuASupprimer As String = gsCheminRepJeux & "\" & SAI_IDJeu.Text
+        If My.Computer.FileSystem.DirectoryExists(dossierJeuASupprimer) Then My.Computer.FileSystem.DeleteDirectory(dossierJeuASupprimer, FileIO.DeleteDirectoryOption.DeleteAllContents)
         EffacerChamps()
         Charge_Liste_Jeux()
     End Sub
