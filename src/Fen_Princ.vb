@@ -227,8 +227,7 @@ Public Class Fen_Princ
             Exit Sub
         End If
         Dim SimagetoDelete = gsCheminBoxArt & "\" & SAI_IDJeu.Text & ".txt"
-        Dim cledujeu As RegistryKey = Registry.LocalMachine
-        Dim cleduJeu_a_supprimer As RegistryKey = cledujeu.CreateSubKey(gsCheminRegistre, RegistryKeyPermissionCheck.ReadWriteSubTree)
+        Dim cleduJeu_a_supprimer As RegistryKey = Registry.LocalMachine.CreateSubKey(gsCheminRegistre, RegistryKeyPermissionCheck.ReadWriteSubTree)
         cleduJeu_a_supprimer.DeleteSubKey(SAI_IDJeu.Text)
 
         'supprime l'image de la box présente dans C:\Users\...\AppData\Local\Microsoft\Windows\GameExplorer\GamesBoxArt\
@@ -248,7 +247,7 @@ Public Class Fen_Princ
         OpenFileDialogImage.Title = "Sélectionner l'image du jeu"
         OpenFileDialogImage.Filter = "Images (*.BMP;*.JPG;*.GIF;*.PNG)|*.BMP;*.JPG;*.GIF;*.PNG|Tous les fichiers (*.*)|*.*"
         OpenFileDialogImage.ShowDialog()
-        Dim NomImage As String = OpenFileDialogImage.FileName.ToString
+        Dim NomImage As String = OpenFileDialogImage.FileName
         If NomImage = Nothing Then Exit Sub
         gsImageEnCours = NomImage
         Using newimage As New FileStream(NomImage, FileMode.Open)
@@ -261,7 +260,7 @@ Public Class Fen_Princ
         OpenFileDialogImage.Title = "Sélectionner l'exécutable du jeu"
         OpenFileDialogImage.Filter = "Programmes (*.EXE;*.BAT)|*.EXE;*.BAT|Tous les fichiers (*.*)|*.*"
         OpenFileDialogImage.ShowDialog()
-        Dim NomExec As String = OpenFileDialogImage.FileName.ToString
+        Dim NomExec As String = OpenFileDialogImage.FileName
         If NomExec = Nothing Then Exit Sub
         SAI_ExecduJeu.Text = NomExec
     End Sub
@@ -305,9 +304,9 @@ Public Class Fen_Princ
         Next i
         Dim sDateHeure As String = Date.Now.ToString("dd/MM/yyyy HH:mm:ss", Globalization.CultureInfo.InvariantCulture)
         Dim sHeureMinute As String = sDateHeure(11) & sDateHeure(12) & sDateHeure(14) & sDateHeure(15)
-        Dim PoidNom As String = Format(ValeurPoidsNom, "0000").ToString
+        Dim PoidNom As String = Format(ValeurPoidsNom, "0000")
         PoidNom = PoidNom(0) & PoidNom(1) & PoidNom(2) & PoidNom(3)
-        Dim PoidExecutable As String = Format(ValeurPoidsExe, "0000").ToString
+        Dim PoidExecutable As String = Format(ValeurPoidsExe, "0000")
         PoidExecutable = PoidExecutable(0) & PoidExecutable(1) & PoidExecutable(2) & PoidExecutable(3)
 
         Dim sDernierGroupe As String = sDateHeure(18) & sDateHeure(17) & sDateHeure(15) & sDateHeure(14) & sDateHeure(12) & sDateHeure(14) & sDateHeure(0) & sDateHeure(1) & "AAAA"
@@ -330,8 +329,7 @@ Public Class Fen_Princ
         My.Computer.FileSystem.CreateDirectory(sDossierAcreerPlayTasks)
         'Sépare le chemin de l'exe et les arguments
         Dim WshShell As New WshShell
-        Dim position As Integer = 0
-        position = InStr(SAI_ExecduJeu.Text.ToLower, ".exe")
+        Dim position As Integer = InStr(SAI_ExecduJeu.Text.ToLower, ".exe")
         Dim sChemin As String
         Dim sArguments As String
 
@@ -358,8 +356,7 @@ Public Class Fen_Princ
     End Sub
 
     Private Sub Creation_ou_modification_Registre(ByVal IDClefRegistre)
-        Dim clefregistre As RegistryKey = Registry.LocalMachine
-        Dim clefjeu As RegistryKey = clefregistre.CreateSubKey(gsCheminRegistre & "\" & IDClefRegistre, RegistryKeyPermissionCheck.ReadWriteSubTree)
+        Dim clefjeu As RegistryKey = Registry.LocalMachine.CreateSubKey(gsCheminRegistre & "\" & IDClefRegistre, RegistryKeyPermissionCheck.ReadWriteSubTree)
         If clefjeu.ValueCount < 4 Then
             clefjeu.SetValue("ConfigInstallType", "3", RegistryValueKind.String)
             clefjeu.SetValue("ApplicationId", "{4046ee27-a9d0-4d1a-a9f2-65065d990678}", RegistryValueKind.String)
@@ -418,7 +415,7 @@ Public Class Fen_Princ
         OpenFileDialogImage.Filter = "Fichiers ZIP (*.ZIP)|*.ZIP|Tous les fichiers (*.*)|*.*"
         OpenFileDialogImage.InitialDirectory = gsRepertoireComplet
         OpenFileDialogImage.ShowDialog()
-        Dim NomFichierZIP As String = OpenFileDialogImage.FileName.ToString
+        Dim NomFichierZIP As String = OpenFileDialogImage.FileName
         '***********
         If NomFichierZIP = Nothing Then Exit Sub
         Dim cheminCompletTXT As String = Nothing
@@ -430,7 +427,7 @@ Public Class Fen_Princ
         zip = System.IO.Packaging.Package.Open(NomFichierZIP, FileMode.Open, FileAccess.Read)
         ' Extract contents.
         For Each part As System.IO.Packaging.PackagePart In zip.GetParts
-            Dim CheminCompletFichier As String = System.IO.Path.Combine(gsRepertoireComplet, part.Uri.OriginalString.ToString.Replace("/", ""))
+            Dim CheminCompletFichier As String = System.IO.Path.Combine(gsRepertoireComplet, part.Uri.OriginalString.Replace("/", ""))
             Using source As Stream = part.GetStream(FileMode.Open, FileAccess.Read)
                 Using target As Stream = File.Create(CheminCompletFichier)
                     Dim buffer(10000) As Byte
